@@ -13,7 +13,7 @@ End Namespace
 Namespace Global.Microsoft.Web.WebView2.WinForms
 
     Public Class WebView2
-        Inherits TextBox
+        Inherits Label
         Implements System.ComponentModel.ISupportInitialize
 
         Public Event CoreWebView2InitializationCompleted As EventHandler(Of Core.CoreWebView2InitializationCompletedEventArgs)
@@ -24,9 +24,8 @@ Namespace Global.Microsoft.Web.WebView2.WinForms
         Public Property ZoomFactor As Double
 
         Public Sub New()
-            Multiline = True
-            [ReadOnly] = True
-            ScrollBars = ScrollBars.Both
+            BorderStyle = BorderStyle.FixedSingle
+            UseMnemonic = False
         End Sub
 
         Public Sub BeginInit() Implements System.ComponentModel.ISupportInitialize.BeginInit

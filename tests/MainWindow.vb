@@ -33,6 +33,11 @@ Friend Class MainWindow
         GetType(Control).GetMethod("OnDragDrop", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Form, {args})
     End Sub
 
+    ''' <summary>Presses a key in the window.</summary>
+    Public Sub Press(key As Keys)
+        GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Form, {New KeyEventArgs(key)})
+    End Sub
+
     ''' <summary>The full path of a photo in tests/photos.</summary>
     Public Shared Function Photo(name As String) As String
         Return IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "photos", name)

@@ -29,13 +29,17 @@ Friend Class MainWindow
 
     ''' <summary>Drops one file on the window.</summary>
     Public Sub Drop(fileName As String)
-        Dim args As New DragEventArgs(New DataObject(DataFormats.FileDrop, New String() {fileName}), 0, 0, 0, DragDropEffects.All, DragDropEffects.All)
-        GetType(Control).GetMethod("OnDragDrop", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Form, {args})
+        Raise(Form, "OnDragDrop", New DragEventArgs(New DataObject(DataFormats.FileDrop, New String() {fileName}), 0, 0, 0, DragDropEffects.All, DragDropEffects.All))
     End Sub
 
     ''' <summary>Presses a key in the window.</summary>
     Public Sub Press(key As Keys)
-        GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Form, {New KeyEventArgs(key)})
+        Raise(Form, "OnKeyDown", New KeyEventArgs(key))
+    End Sub
+
+    ''' <summary>Raises a control's event as the control itself does, through its On... method.</summary>
+    Public Shared Sub Raise(target As Control, onEvent As String, args As EventArgs)
+        GetType(Control).GetMethod(onEvent, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {args})
     End Sub
 
     ''' <summary>The full path of a photo in tests/photos.</summary>

@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 Public Class PasteCopyTests
     Private Const kml As String = "<?xml version=""1.0"" encoding=""UTF-8""?><kml xmlns=""http://www.opengis.net/kml/2.2""><Placemark><Point><coordinates>4.8952,52.3702,0</coordinates></Point></Placemark></kml>"
 
@@ -59,8 +57,7 @@ Public Class PasteCopyTests
                 Assert.Equal("52.3702,4.8952", Clipboard.GetText())
 
                 ' The link label's context menu
-                GetType(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance) _
-                    .Invoke(.lnkLongitude, {New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0)})
+                MainWindow.Raise(.lnkLongitude, "OnMouseDown", New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0))
                 .mnuCopyValue.PerformClick()
                 Assert.Equal("4.895200000", Clipboard.GetText())
                 .mnuCopyDegreesDecimalMinutes.PerformClick()

@@ -12,8 +12,8 @@ Public Class frmMain
     Private Property defaultURL As String = "https://maps.google.com/maps?z=1&t=m&q=loc:{LAT}+{LON}"
 
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        ' This call is not awaited. The blank page is set once CoreWebView2InitializationCompleted
-        ' reports success.
+        ' This call is not awaited. CoreWebView2InitializationCompleted sets the blank page on
+        ' success, then handles the command-line file.
         webviewer.EnsureCoreWebView2Async(Nothing)
 
         setLabels()
@@ -21,8 +21,6 @@ Public Class frmMain
         ' The custom URL must be read before the command-line file is handled, or an auto-loaded
         ' location would use the default URL.
         tryReadCustomUrlFile()
-        'check for commandline
-        checkCommandLineParameter()
     End Sub
 
     Private Sub WebView_DragEnter(sender As Object, e As DragEventArgs)
@@ -165,7 +163,7 @@ Public Class frmMain
         ' Photos\a.jpg".
         Dim filename As String = getCommandLine().Trim()
         ' Auto-load is forced for a command-line file, and the process exits as soon as the file
-        ' loads. The window then never stays open, because this runs inside Load.
+        ' loads. The window then only shows while the viewer starts.
         If filename.Length > 0 AndAlso loadFile(filename, True) Then
             'success: close app
             Environment.Exit(0)
@@ -678,5 +676,7 @@ Public Class frmMain
         If e.IsSuccess Then
             setToBlankPage()
         End If
+        ' The viewer cannot navigate before it has started, so the file is loaded only now.
+        checkCommandLineParameter()
     End Sub
 End Class

@@ -1,5 +1,6 @@
 ' Stand-in for the WebView2 browser control (Microsoft.Web.WebView2), compiled on builds outside
-' Windows, where that engine cannot run. It shows the page it is given as read-only text.
+' Windows, where that engine cannot run. It shows the page it is given as read-only text. As the
+' engine does, it starts only once the window's message loop runs, and cannot navigate before then.
 
 Namespace Global.Microsoft.Web.WebView2.Core
 
@@ -34,12 +35,16 @@ Namespace Global.Microsoft.Web.WebView2.WinForms
         Public Sub EndInit() Implements System.ComponentModel.ISupportInitialize.EndInit
         End Sub
 
-        Public Function EnsureCoreWebView2Async(environment As Object) As Task
+        Private started As Boolean
+
+        Public Async Function EnsureCoreWebView2Async(environment As Object) As Task
+            Await Task.Yield()
+            started = True
             RaiseEvent CoreWebView2InitializationCompleted(Me, New Core.CoreWebView2InitializationCompletedEventArgs())
-            Return Task.CompletedTask
         End Function
 
         Public Sub NavigateToString(htmlContent As String)
+            If Not started Then Throw New InvalidOperationException("The viewer has not started yet.")
             Text = htmlContent
         End Sub
     End Class

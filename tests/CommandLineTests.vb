@@ -6,8 +6,10 @@ Public Class CommandLineTests
         Dim start As New ProcessStartInfo("mono", $"""{Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "quickPGE.exe")}"" ""{MainWindow.Photo("amsterdam.jpg")}""") With {
             .UseShellExecute = False, .RedirectStandardOutput = True}
         Using program = System.Diagnostics.Process.Start(start)
+            Dim exited = program.WaitForExit(60000)
+            If Not exited Then program.Kill()
+            Assert.True(exited)
             Dim output = program.StandardOutput.ReadToEnd()
-            Assert.True(program.WaitForExit(60000))
             Assert.Equal(0, program.ExitCode)
             Assert.Equal("https://maps.google.com/maps?z=1&t=m&q=loc:52.3702+4.8952", output.Trim())
         End Using

@@ -18,6 +18,8 @@ Friend Class MainWindow
             .SetValue(Global.quickPGE.My.MyProject.Application, New ReadOnlyCollection(Of String)(commandLine))
         Form = New frmMain()
         Form.Show()
+        ' The viewer starts once the message loop runs, as it does in the program.
+        Application.DoEvents()
     End Sub
 
     Private Sub closer_Tick(sender As Object, e As EventArgs) Handles closer.Tick

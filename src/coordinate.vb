@@ -475,6 +475,8 @@ Public Class coordinate
         Dim isValid As Boolean
         If tryParseDecimalDP(latitudeDegrees, latDeg) AndAlso tryParseDecimalDP(latitudeMinutes, latMin) AndAlso tryParseDecimalDP(latitudeSeconds, latSec) Then
             latitude = convertDegreesMinutesSeconds(latDeg, latMin, latSec, isValid)
+            ' A parsed -0 loses its sign, so the minus is taken from the text.
+            If latitudeDegrees.StartsWith("-") Then latitude = -Math.Abs(latitude)
             Return isValid AndAlso isValidLatitude(latitude)
         End If
         Return False
@@ -484,6 +486,7 @@ Public Class coordinate
         Dim isValid As Boolean
         If tryParseDecimalDP(longitudeDegrees, lonDeg) AndAlso tryParseDecimalDP(longitudeMinutes, lonMin) AndAlso tryParseDecimalDP(longitudeSeconds, lonSec) Then
             longitude = convertDegreesMinutesSeconds(lonDeg, lonMin, lonSec, isValid)
+            If longitudeDegrees.StartsWith("-") Then longitude = -Math.Abs(longitude)
             Return isValid AndAlso isValidLongitude(longitude)
         End If
         Return False

@@ -542,7 +542,13 @@ Public Class PhotoInfo
             .exifDate = exifDate,
             .comment = comment,
             .cameraManufacturer = cameraManufacturer,
-            .cameraModel = cameraModel}
+            .cameraModel = cameraModel,
+            .focalLength35 = focalLength35,
+            .camera = camera,
+            ._originalLatitude = _originalLatitude,
+            ._originalLongitude = _originalLongitude,
+            ._originalElevation = _originalElevation,
+            ._originalDirection = _originalDirection}
     End Function
 
 

@@ -26,8 +26,15 @@ Public Class PhotoInfoTests
         Assert.Equal("4°53.712’ E", photo.getFormattedLongitude(2))
         Assert.Equal("", New PhotoInfo().getFormattedLatitude(0))
 
+        photo.camera = "E-M5"
+        photo.focalLength35 = 24
         Dim copy = photo.clone()
         Assert.True(copy.Equals(photo))
+        Assert.Equal(photo.latitude, copy.latitude)
+        Assert.Equal("E-M5", copy.camera)
+        Assert.Equal(24, copy.focalLength35)
+        Assert.False(copy.photoWasChanged())
+        copy.restore()
         Assert.Equal(photo.latitude, copy.latitude)
         Assert.False(PhotoInfo.readFromFile(MainWindow.Photo("amsterdam.jpg")).Equals(photo))
         Assert.Null(PhotoInfo.readFromFile(MainWindow.Photo("missing.jpg")))

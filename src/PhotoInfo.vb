@@ -510,7 +510,7 @@ Public Class PhotoInfo
     ''' Equality depends only on guid; no other field is compared.
     ''' </summary>
     Overrides Function Equals(m As Object) As Boolean
-        If m Is Nothing Then
+        If Not TypeOf m Is PhotoInfo Then
             Return False
         Else
             Return (CType(m, PhotoInfo).guid = guid)
@@ -746,12 +746,6 @@ Public Class PhotoInfo
                     .focalLength35 = p.equivalentFocalLength
 
 
-                    ' The originals for position and elevation are taken before a 0,0 position is
-                    ' cleared below, so they keep whatever the file held.
-                    ._originalLatitude = .latitude
-                    ._originalLongitude = .longitude
-                    ._originalElevation = .elevation
-
                     .camera = p.EquipmentModel
                     ' A 0,0 position from the file counts as no position.
                     If .latitude.HasValue And .longitude.HasValue AndAlso (.latitude = 0 And .longitude = 0) Then
@@ -759,8 +753,11 @@ Public Class PhotoInfo
                         .longitude = Nothing
                     End If
 
-                    ' The original direction is captured last, together with the other originals,
-                    ' so restore() and directionWasChanged() compare against the file's value.
+                    ' The originals are captured last, after a 0,0 position is cleared, so restore()
+                    ' and the *WasChanged checks compare against the values as read.
+                    ._originalLatitude = .latitude
+                    ._originalLongitude = .longitude
+                    ._originalElevation = .elevation
                     ._originalDirection = .direction
 
                 End With
@@ -955,16 +952,16 @@ Public Class PhotoInfo
     End Function
 
     ''' <summary>
-    ''' Uses eight 45° sectors starting at 0°, e.g. 100 gives floor(100 / 45) = 2, which is "E".
-    ''' Negative angles are mirrored first, so -90 is also "E".
+    ''' Uses eight 45° sectors centred on each direction, e.g. 100 gives floor(122.5 / 45) = 2,
+    ''' which is "E". Negative angles are turned into their positive equivalent, so -90 is "W".
     ''' </summary>
     Private Function cardinalDegrees(degrees As Double) As String
 
         Try
-            If degrees < 0 Then degrees *= -1
+            If degrees < 0 Then degrees = degrees Mod 360 + 360
             Dim cardinalDirections As String() = {"N", "NE", "E", "SE", "S", "SW", "W", "NW"}
 
-            Return cardinalDirections(CInt(Math.Floor((degrees Mod 360) / 45)))
+            Return cardinalDirections(CInt(Math.Floor(((degrees + 22.5) Mod 360) / 45)))
         Catch ex As Exception
             Return String.Empty
         End Try

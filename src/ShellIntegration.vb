@@ -84,15 +84,18 @@ Public Class ShellIntegration
                 ' Writing under CurrentUser\Software\Classes keeps the entry per user and needs no
                 ' admin rights.
                 reg = My.Computer.Registry.CurrentUser
-                Dim applicationKey As RegistryKey = _
+                Using applicationKey As RegistryKey = _
                            reg.CreateSubKey( _
                                String.Format("Software\Classes\{0}\shell\{1}", strProgId, SHELL_VERB))
-                ' The default value is the menu text Explorer shows.
-                applicationKey.SetValue(String.Empty, "Show GPS Location In Browser")
-                applicationKey.SetValue("icon", getApplicationPath())
+                    ' The default value is the menu text Explorer shows.
+                    applicationKey.SetValue(String.Empty, "Show GPS Location In Browser")
+                    applicationKey.SetValue("icon", getApplicationPath())
+                End Using
 
-                reg.CreateSubKey( _
-                    String.Format("Software\Classes\{0}\shell\{1}\command", strProgId, SHELL_VERB)).SetValue(String.Empty, getApplicationCallingPath())
+                Using commandKey As RegistryKey = reg.CreateSubKey( _
+                    String.Format("Software\Classes\{0}\shell\{1}\command", strProgId, SHELL_VERB))
+                    commandKey.SetValue(String.Empty, getApplicationCallingPath())
+                End Using
 
             Catch ex As Exception
                 Return False
@@ -110,10 +113,12 @@ Public Class ShellIntegration
             Try
                 ' A verb that is already absent counts as removed, so DeleteSubKeyTree is never
                 ' called on a missing key.
-                If My.Computer.Registry.CurrentUser.OpenSubKey(String.Format( _
-                "Software\Classes\{0}\shell\{1}", strProgId, SHELL_VERB)) Is Nothing Then
-                    Return True
-                End If
+                Using verbKey As RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey(String.Format( _
+                "Software\Classes\{0}\shell\{1}", strProgId, SHELL_VERB))
+                    If verbKey Is Nothing Then
+                        Return True
+                    End If
+                End Using
 
                 Dim reg As Microsoft.Win32.RegistryKey
                 reg = My.Computer.Registry.CurrentUser
@@ -142,19 +147,22 @@ Public Class ShellIntegration
         Try
             ' UserChoice holds the handler the user picked in Explorer, so it wins over the
             ' machine-wide mapping in ClassesRoot.
-            Dim explorerFileExtKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey(String.Format( _
+            Using explorerFileExtKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey(String.Format( _
                "Software\Microsoft\Windows\CurrentVersion\Explorer\FileExts\{0}\userchoice", extension))
 
-            If explorerFileExtKey Is Nothing Then
-                ' No key. Try the standard one.
-                If My.Computer.Registry.ClassesRoot.OpenSubKey(extension) Is Nothing Then
-                    Return Nothing ' Extension doesn't even exist!
+                If explorerFileExtKey Is Nothing Then
+                    ' No key. Try the standard one.
+                    Using extensionKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.ClassesRoot.OpenSubKey(extension)
+                        If extensionKey Is Nothing Then
+                            Return Nothing ' Extension doesn't even exist!
+                        End If
+                        ' The default value of ClassesRoot\.ext is the ProgId.
+                        Return extensionKey.GetValue(String.Empty)
+                    End Using
+                Else
+                    Return explorerFileExtKey.GetValue("ProgId")
                 End If
-                ' The default value of ClassesRoot\.ext is the ProgId.
-                Return My.Computer.Registry.ClassesRoot.OpenSubKey(extension).GetValue(String.Empty)
-            Else
-                Return explorerFileExtKey.GetValue("ProgId")
-            End If
+            End Using
 
         Catch ex As Exception
             ' Any registry error is treated like an unknown extension, so the caller skips it.

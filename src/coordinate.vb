@@ -229,15 +229,11 @@ Public Class coordinate
         ' The sign is dropped; getFormattedLatitude and getFormattedLongitude add the hemisphere
         ' letter. Example: 49.2192 gives 49°. 0.2192 × 60 = 13.152, so 13'. 0.152 × 60 = 9.12".
         ' Degrees and minutes are truncated; seconds are rounded to two places.
-        Dim Degrees As Decimal = Abs(DecimalDegrees)
-        Dim Minutes_1 As Decimal = Abs(DecimalDegrees)
-        Minutes_1 = Truncate(Minutes_1): Degrees = Minutes_1
-        Minutes_1 = Abs(DecimalDegrees) : Dim Minutes_2 As Decimal
-        Minutes_2 = (Minutes_1 - Truncate(Minutes_1)) * 60
-        Dim Seconds_1 As Decimal = (Minutes_2 - Truncate(Minutes_2))
-        Dim Seconds_2 As Decimal = Truncate(Minutes_2) : Minutes_2 = Seconds_2
-        Seconds_2 = Seconds_1 * 60
-        Return String.Format(numbFormat, "{0}{1}{2}{3}{4:0.00}{5}", Degrees, degreesSymbol, Minutes_2, minutesSymbol, Seconds_2, secondsSymbol)
+        Dim Degrees As Decimal = Truncate(Abs(DecimalDegrees))
+        Dim decimalMinutes As Decimal = (Abs(DecimalDegrees) - Degrees) * 60
+        Dim Minutes As Decimal = Truncate(decimalMinutes)
+        Dim Seconds As Decimal = (decimalMinutes - Minutes) * 60
+        Return String.Format(numbFormat, "{0}{1}{2}{3}{4:0.00}{5}", Degrees, degreesSymbol, Minutes, minutesSymbol, Seconds, secondsSymbol)
     End Function
 
     ''' <summary>
@@ -249,8 +245,7 @@ Public Class coordinate
         numbFormat.NumberDecimalSeparator = "."
         Dim degreesSymbol As String = "°"
         Dim minutesSymbol As String = "'"
-        Dim Degrees As Decimal = Abs(DecimalDegrees)
-        Dim wholeMinutes As Decimal = Abs(DecimalDegrees) : wholeMinutes = Truncate(wholeMinutes) : Degrees = wholeMinutes
+        Dim Degrees As Decimal = Truncate(Abs(DecimalDegrees))
         ' Example: 49.2192 gives 49° and 0.2192 × 60 = 13.152', shown to three places. The sign is
         ' dropped as in the seconds form.
         Dim decimalMinutes As Decimal = (Abs(DecimalDegrees) - Truncate(Abs(DecimalDegrees))) * 60

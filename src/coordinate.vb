@@ -174,8 +174,7 @@ Public Class coordinate
             ' line turns it into the central angle in radians.
             Dim haversine As Decimal = (Pow(Sin(Convert.ToDouble(dLatDif) / 2), 2)) + (Cos(dLat) * Cos(dLat2) * (Pow(Sin(Convert.ToDouble(LonDif) / 2), 2)))
             Dim angularDistance As Decimal = 2 * Asin(Sqrt(Convert.ToDouble(haversine)))
-            Dim Bearing As Decimal = (R * angularDistance)
-            Return Bearing
+            Return R * angularDistance
         End If
     End Function
 
@@ -205,8 +204,8 @@ Public Class coordinate
         ' km gives about 0.0899 degrees. At latitude ±90 the measured length is zero and the
         ' Decimal division throws.
         Dim pt1 As New coordinate(Me.latitude, Me.longitude + 1)
-        Dim pt2 As Decimal = pt1.distanceTo(Me)
-        Return distance / pt2
+        Dim degreeLength As Decimal = pt1.distanceTo(Me)
+        Return distance / degreeLength
     End Function
 
     Public Function calc_vertical_movement(ByVal desiredDistance As Decimal) As Decimal
@@ -597,7 +596,7 @@ Public Class coordinate
     Private Shared Function isValidLatitude(ByVal latitude As Decimal) As Boolean
         Return (latitude >= -90 AndAlso latitude <= 90)
     End Function
-    Private Shared Function isValidLongitude(ByVal longitude As String) As Boolean
+    Private Shared Function isValidLongitude(ByVal longitude As Decimal) As Boolean
         Return (longitude >= -180 AndAlso longitude <= 180)
     End Function
 

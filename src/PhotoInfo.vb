@@ -298,7 +298,7 @@ Public Class PhotoInfo
     Public Function getTempereature() As Double
         Return _temperature
     End Function
-    Public Function hasTemperature() As Double
+    Public Function hasTemperature() As Boolean
         Return _temperatureSet
     End Function
 
@@ -401,8 +401,7 @@ Public Class PhotoInfo
         ElseIf Not value2.HasValue Then
             Return Not value1.HasValue
         Else
-            Dim values As Boolean? = (value1 = value2)
-            Return values
+            Return value1 = value2
         End If
     End Function
 
@@ -575,7 +574,6 @@ Public Class PhotoInfo
         End Get
     End Property
 
-    Private ReturnValue As String = "'"
     Private DegreeSymbol As String = "°"
     Private MinutesSymbol As String = "’"
     Private secondsSymbol As String = """"
@@ -643,7 +641,7 @@ Public Class PhotoInfo
             Dim numOfTags As Integer = getInt16(makernote, 0)
 
             Dim djiFound = False
-            Dim direction2 As Double = 0
+            Dim yaw As Double = 0
             Dim found As Boolean = False
 
             For i = 0 To numOfTags - 1
@@ -664,9 +662,9 @@ Public Class PhotoInfo
 
                     If tagType = 11 AndAlso tagNumber = 7 Then
                         'Orientation
-                        direction2 = getSingle(makernote, start + (i * 12 + 8))
+                        yaw = getSingle(makernote, start + (i * 12 + 8))
                         ' Maps a signed yaw onto 0..360, e.g. -90 becomes 270 and 45 stays 45.
-                        direction2 = (direction2 + 360) Mod 360
+                        yaw = (yaw + 360) Mod 360
                         found = True
                     End If
 
@@ -677,7 +675,7 @@ Public Class PhotoInfo
 
             If djiFound AndAlso found Then
 
-                Return direction2 'Yaw!
+                Return yaw
             End If
             Return Nothing
 
@@ -928,13 +926,11 @@ Public Class PhotoInfo
         Dim degrees As Decimal = Math.Abs(DecimalDegrees)
         Dim wholePart As Decimal = Math.Truncate(degrees)
         Dim fractionalPart As Decimal = degrees - Math.Truncate(degrees)
-        Dim preMinutes As Decimal = fractionalPart * 60
-        Dim minutes As Decimal = preMinutes - Math.Truncate(preMinutes)
-        Dim seconds As Decimal = Math.Truncate(preMinutes)
+        Dim decimalMinutes As Decimal = fractionalPart * 60
+        Dim minuteFraction As Decimal = decimalMinutes - Math.Truncate(decimalMinutes)
+        Dim wholeMinutes As Decimal = Math.Truncate(decimalMinutes)
 
-        Dim returnValue As String = String.Format(GPSdecSeparator, "{0}{1}{2}{3}{4:0.00}{5}", wholePart, DegreeSymbol, seconds, MinutesSymbol, minutes * 60, secondsSymbol)
-
-        Return returnValue
+        Return String.Format(GPSdecSeparator, "{0}{1}{2}{3}{4:0.00}{5}", wholePart, DegreeSymbol, wholeMinutes, MinutesSymbol, minuteFraction * 60, secondsSymbol)
     End Function
     ''' <summary>
     ''' Example: 52.5125 gives 52°30.750’, since 0.5125 × 60 = 30.75 minutes. The sign is dropped,
@@ -945,10 +941,7 @@ Public Class PhotoInfo
         Dim wholePart As Decimal = Math.Truncate(degrees)
         Dim fractionalPart As Decimal = degrees - Math.Truncate(degrees)
         Dim minutes As Decimal = fractionalPart * 60
-        ReturnValue = String.Format(GPSdecSeparator, "{0}{1}{2:0.000}{3}", wholePart, DegreeSymbol, minutes, MinutesSymbol)
-
-
-        Return ReturnValue
+        Return String.Format(GPSdecSeparator, "{0}{1}{2:0.000}{3}", wholePart, DegreeSymbol, minutes, MinutesSymbol)
     End Function
 
     ''' <summary>

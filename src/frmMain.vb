@@ -301,10 +301,8 @@ Public Class frmMain
         Dim result As MsgBoxResult = MsgBoxResult.Yes
 
         If askConfirmation Then
-            ' The style flags add up to 1 + 2 = 3, which is the value of YesNoCancel, so the
-            ' dialog can return Yes; DefaultButton3 makes Cancel the default, so pressing Enter
-            ' opens nothing.
-            result = MsgBox("Do you want to open the created file with its default program?", CType(MsgBoxStyle.OkCancel + MsgBoxStyle.AbortRetryIgnore + MsgBoxStyle.Question + MsgBoxStyle.DefaultButton3, MsgBoxStyle), "Open file?")
+            ' DefaultButton3 makes Cancel the default, so pressing Enter opens nothing.
+            result = MsgBox("Do you want to open the created file with its default program?", MsgBoxStyle.YesNoCancel + MsgBoxStyle.Question + MsgBoxStyle.DefaultButton3, "Open file?")
         End If
 
         ' Without a confirmation request, result stays Yes and the target opens directly.
@@ -314,7 +312,7 @@ Public Class frmMain
                 ' A URL passed here opens in the default browser.
                 Process.Start(file)
             Catch ex As Exception
-                MsgBox("Unable to read file: " & ex.Message, CType(MsgBoxStyle.OkOnly + MsgBoxStyle.Information, MsgBoxStyle), "Error while opening file")
+                MsgBox("Unable to read file: " & ex.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Information, "Error while opening file")
             End Try
         End If
     End Sub
